@@ -75,8 +75,13 @@ Public Class Frm集計明細
 		gblnCancel = False
 	End Sub
 
-	Protected Overrides Sub OnShown(ByVal e As EventArgs)
-		MyBase.OnShown(e)
+	'表示されるたびに集計する
+	Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+		MyBase.OnVisibleChanged(e)
+		If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
+	End Sub
+
+	Private Sub sub集計実行()
 		Refresh()
 		gblnCancel = False
 		Try
