@@ -227,6 +227,7 @@ Public Class Frmプリント範囲
 		If Not Fkey(intKey) Then Exit Sub
 		If intKey = 13 Then
 			Call Sub担当者変更(InputBox("担当者番号を入力してください。", "担当者", Format(glngIni担当者, "00000")))
+			Activate()
 		Else
 			RaiseEvent Frmプリント範囲_Out(intKey)
 		End If

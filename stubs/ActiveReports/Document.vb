@@ -41,30 +41,28 @@ Namespace DataDynamics.ActiveReports
 		Public Function Render(ByVal sngDpi As Single, ByVal intPageCount As Integer) As Bitmap
 			Dim bmp As New Bitmap(CInt(Width * sngDpi), CInt(Height * sngDpi))
 			bmp.SetResolution(sngDpi, sngDpi)
-			Using g As Graphics = Graphics.FromImage(bmp)
+			Using g As Graphics = Graphics.FromImage(bmp), pen As New Pen(Color.Black, 1)
 				g.Clear(Color.White)
-				g.ScaleTransform(sngDpi, sngDpi)
 				g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
-				Using pen As New Pen(Color.Black, 1 / sngDpi)
-					For Each item As Object() In mlstItem
-						Dim rect As RectangleF = CType(item(1), RectangleF)
-						Select Case CStr(item(0))
-							Case "Fill"
-								Using br As New SolidBrush(CType(item(2), Color))
-									g.FillRectangle(br, rect)
-								End Using
-							Case "Line"
-								g.DrawLine(pen, rect.Left, rect.Top, rect.Right, rect.Bottom)
-							Case Else
-								Dim fmt As New StringFormat With {.Alignment = CType(item(3), StringAlignment), .LineAlignment = StringAlignment.Center,
-								  .FormatFlags = StringFormatFlags.NoWrap}
-								Using fnt As New Font("IPAGothic", CSng(item(4)) / 72, If(CBool(item(5)), FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Inch)
-									g.DrawString(CStr(item(2)).Replace(ChrW(1), CStr(intPageCount)), fnt, Brushes.Black, rect, fmt)
-								End Using
-								If CBool(item(6)) Then g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
-						End Select
-					Next
-				End Using
+				For Each item As Object() In mlstItem
+					Dim r As RectangleF = CType(item(1), RectangleF)
+					Dim rect As New RectangleF(r.X * sngDpi, r.Y * sngDpi, r.Width * sngDpi, r.Height * sngDpi)
+					Select Case CStr(item(0))
+						Case "Fill"
+							Using br As New SolidBrush(CType(item(2), Color))
+								g.FillRectangle(br, rect)
+							End Using
+						Case "Line"
+							g.DrawLine(pen, rect.Left, rect.Top, rect.Right, rect.Bottom)
+						Case Else
+							Dim fmt As New StringFormat With {.Alignment = CType(item(3), StringAlignment), .LineAlignment = StringAlignment.Center,
+							  .FormatFlags = StringFormatFlags.NoWrap}
+							Using fnt As New Font("IPAGothic", CSng(item(4)) * sngDpi / 72, If(CBool(item(5)), FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
+								g.DrawString(CStr(item(2)).Replace(ChrW(1), CStr(intPageCount)), fnt, Brushes.Black, rect, fmt)
+							End Using
+							If CBool(item(6)) Then g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
+					End Select
+				Next
 			End Using
 			Return bmp
 		End Function

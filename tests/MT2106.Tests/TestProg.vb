@@ -37,7 +37,7 @@ Public Module TestProg
 	''' Runs the program with fresh shared objects, as a new process would. The action runs in
 	''' the print range dialog once it is shown; the dialog is then closed, which ends the program.
 	''' </summary>
-	Public Sub Start(ByVal action As Action(Of mFrmMT2106))
+	Public Sub Start(ByVal action As Action(Of mFrmMT2106), Optional ByVal blnClose As Boolean = True)
 		'プログラムの場所（テストホストの場所）に設定ファイルを置く
 		Directory.CreateDirectory(strIniDir)
 		File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "共通設定.xml"), strIniDir & "共通設定.xml", True)
@@ -56,7 +56,7 @@ Public Module TestProg
 								  Catch ex As Exception
 									  exAction = ex
 								  End Try
-								  If dlg.Visible Then dlg.Close()
+								  If blnClose Then dlg.Close()
 							  End Sub
 		Dim hdl As Threading.ThreadExceptionEventHandler = Sub(s, e)
 															   exAction = If(exAction, e.Exception)
