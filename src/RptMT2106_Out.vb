@@ -422,7 +422,7 @@ Public Class RptMT2106_Out
                             dtbTitle.Rows.Add(drTitleRow)
                         End If
 
-                        If .gudt項目Data(intI).mintFlag = 10 Or .gudt項目Data(intI).mintFlag = 10 Then
+                        If .gudt項目Data(intI).mintFlag = 10 Or .gudt項目Data(intI).mintFlag = 11 Then
                             intJ = intJ + 1
                             drTitleRow = dtbTitle.NewRow
                             drTitleRow.Item("POSY") = .gudt項目Data(intI).mintPosY

@@ -25,6 +25,11 @@ Public Class FreeSelectTests
 				  Tick(gFrmプリント範囲.gFrm部門選択, 1)
 				  Assert.True(FetchTests.Fetch(frm, "2024/03"))
 				  Assert.Equal({"2-20", "99999-20"}, gdtbMain.Rows.Cast(Of DataRow).Select(Function(r) r("TENPO") & "-" & r("BUMON")).Distinct.ToArray)
+				  '帳票の検索条件：店舗(フラグ11)も部門も自由選択
+				  Dim rpt As New RptMT2106_Out
+				  rpt.Run()
+				  Dim grp = rpt.Sections("GrpHead")
+				  Assert.Equal({"店舗コード:|自由選択", "部門:|自由選択"}, {grp.Controls(4).Text.Trim & "|" & grp.Controls(14).Text, grp.Controls(7).Text.Replace(" ", "").Replace("　", "") & "|" & grp.Controls(19).Text})
 			  End Sub)
 	End Sub
 
