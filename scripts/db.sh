@@ -8,7 +8,7 @@ command -v mono >/dev/null || pkgs="$pkgs mono-complete"
 command -v xvfb-run >/dev/null || pkgs="$pkgs xvfb xauth"
 [ -e /usr/lib/libgdiplus.so ] || [ -e /usr/lib/x86_64-linux-gnu/libgdiplus.so.0 ] || pkgs="$pkgs libgdiplus"
 fc-list 2>/dev/null | grep -qi ipagothic || pkgs="$pkgs fonts-ipafont-gothic"
-ls /usr/lib/postgresql/*/bin/initdb >/dev/null 2>&1 || pkgs="$pkgs postgresql"
+ls /usr/lib/postgresql/*/bin/initdb >/dev/null 2>&1 && command -v psql >/dev/null || pkgs="$pkgs postgresql"
 if [ -n "$pkgs" ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $pkgs >/dev/null

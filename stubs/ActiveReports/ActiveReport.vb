@@ -44,7 +44,6 @@ Namespace DataDynamics.ActiveReports
 		Public Property Alignment As StringAlignment = StringAlignment.Near
 		Public Property FontSize As Single = 9
 		Public Property Bold As Boolean
-		Public Property Border As Boolean
 	End Class
 
 	Public Class TextBox
@@ -108,7 +107,6 @@ Namespace DataDynamics.ActiveReports
 	''' A report: its layout, fields and events, and Run, which fills Document with pages.
 	''' </summary>
 	Public Class ActiveReport
-		Implements IDisposable
 
 		Public Class FetchEventArgs
 			Inherits EventArgs
@@ -167,7 +165,6 @@ Namespace DataDynamics.ActiveReports
 					ctl.Visible = (CStr(xCtl.Attribute("Visible")) <> "0")
 					ctl.FontSize = FncSng(xCtl, "FontSize", 9)
 					ctl.Bold = (CStr(xCtl.Attribute("Bold")) = "1")
-					ctl.Border = (CStr(xCtl.Attribute("Border")) = "1")
 					Select Case CStr(xCtl.Attribute("Alignment"))
 						Case "Right" : ctl.Alignment = StringAlignment.Far
 						Case "Center" : ctl.Alignment = StringAlignment.Center
@@ -261,10 +258,6 @@ Namespace DataDynamics.ActiveReports
 			If footer Is Nothing Then Exit Sub
 			footer.OnFormat()
 			If footer.Visible Then mpage.Add(footer, PageHeight - Margin - footer.Height, Margin)
-		End Sub
-
-		Public Sub Dispose() Implements IDisposable.Dispose
-			Document.Pages.Clear()
 		End Sub
 
 	End Class

@@ -33,7 +33,7 @@ Namespace DataDynamics.ActiveReports
 				If ctl.DataField = "#PageCount" Then
 					strText = If(CType(ctl, TextBox).SummaryRunning = SummaryRunning.None, ChrW(1), CStr(Number))
 				End If
-				mlstItem.Add({"Text", rect, strText, ctl.Alignment, ctl.FontSize, ctl.Bold, ctl.Border})
+				mlstItem.Add({"Text", rect, strText, ctl.Alignment, ctl.FontSize, ctl.Bold})
 			Next
 		End Sub
 
@@ -60,7 +60,6 @@ Namespace DataDynamics.ActiveReports
 							Using fnt As New Font("IPAGothic", CSng(item(4)) * sngDpi / 72, If(CBool(item(5)), FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
 								g.DrawString(CStr(item(2)).Replace(ChrW(1), CStr(intPageCount)), fnt, Brushes.Black, rect, fmt)
 							End Using
-							If CBool(item(6)) Then g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
 					End Select
 				Next
 			End Using
@@ -185,12 +184,6 @@ Namespace DataDynamics.ActiveReports.Viewer
 				Next
 				ShowPage(1)
 			End Set
-		End Property
-
-		Public ReadOnly Property CurrentPage As Integer
-			Get
-				Return mintPage
-			End Get
 		End Property
 
 		Public Sub ShowPage(ByVal intPage As Integer)
