@@ -32,13 +32,7 @@ Public MustInherit Class Frm選択
 	Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 		MyBase.OnLoad(e)
 		If mlst.Items.Count = 0 Then
-			Dim dtb As New DataTable
-			Using cmd As New Npgsql.NpgsqlCommand(mstrSQL, gFrmプリント範囲.mcnnMate)
-				If mstrSQL.Contains("@p1") Then cmd.Parameters.AddWithValue("p1", gintIni会社)
-				Using adp As New Npgsql.NpgsqlDataAdapter(cmd)
-					adp.Fill(dtb)
-				End Using
-			End Using
+			Dim dtb As DataTable = gFrmMs_Get.FncDataTable_Get(mstrSQL, If(mstrSQL.Contains("@p1"), New Object() {gintIni会社}, New Object() {}))
 			ReDim mintCd(dtb.Rows.Count - 1)
 			ReDim mblnSel(dtb.Rows.Count - 1)
 			For intI As Integer = 0 To dtb.Rows.Count - 1

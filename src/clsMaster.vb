@@ -19,7 +19,7 @@ Public Class clsMaster
 		End Using
 	End Function
 
-	Protected Function FncDataTable_Get(ByVal strSQL As String, ParamArray objPara() As Object) As DataTable
+	Public Function FncDataTable_Get(ByVal strSQL As String, ParamArray objPara() As Object) As DataTable
 		Dim dtb As New DataTable
 		Using cmd As New Npgsql.NpgsqlCommand(strSQL, mcnnMate)
 			For intI As Integer = 0 To objPara.Length - 1
