@@ -95,7 +95,8 @@ Public Class Frm集計明細
 			gblnCancel = True
 			MsgBox(ex.Message)
 		End Try
-		Close()
+		'Closeは別のモーダルフォームがアクティブだとMonoで無視されるため、DialogResultで閉じる
+		DialogResult = DialogResult.OK
 	End Sub
 
 	''' <summary>

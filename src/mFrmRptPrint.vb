@@ -31,7 +31,8 @@ Public Class mFrmRptPrint
 
 	Protected Overrides Sub OnShown(ByVal e As EventArgs)
 		MyBase.OnShown(e)
-		If gintPrintType <> 1 Then Close()
+		'Closeは別のモーダルフォームがアクティブだとMonoで無視されるため、DialogResultで閉じる
+		If gintPrintType <> 1 Then DialogResult = DialogResult.OK
 	End Sub
 
 End Class
