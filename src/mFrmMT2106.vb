@@ -1401,7 +1401,7 @@ Public Class mFrmMT2106
 		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm2 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm14 & ","
 
 
-		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm1 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm19 & ","
+		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm2 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm19 & ","
 		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm2 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm15 & ","
 		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm3 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm16 & ","
 		strData = strData & gudt帳票ヘッダー項目Data(2).mstrHeaderNm3 & "_" & gudt帳票ヘッダー項目Data(3).mstrHeaderNm17 & ","
@@ -1785,7 +1785,7 @@ Public Class mFrmMT2106
 		If Fnc月次ﾃﾞｰﾀ取得 Then
 
 			With gFrmプリント範囲
-				.CntFP.mcntFPintPbar(1) = 3
+				.CntFP.mcntFPintPbar(1) = 6
 				.CntFP.cntsubFP_Disp(6)
 
 				With gFrm集計明細
@@ -2079,7 +2079,7 @@ Public Class mFrmMT2106
 		Select Case intType
 			Case 1
 				rowFind("D_KOSU") = CDec(rowFind("D_KOSU")) + gItemData.decKosu
-				rowFind("D_DKEI") = CDec(rowFind("D_DKEI")) + gItemData.decUrkei
+				rowFind("D_DKEI") = CDec(rowFind("D_DKEI")) + gItemData.decDkei
 				rowFind("D_URKEI") = CDec(rowFind("D_URKEI")) + gItemData.decUrkei
 				rowFind("D_SORI") = CDec(rowFind("D_SORI")) + gItemData.decSori
 			Case 2
@@ -2089,8 +2089,8 @@ Public Class mFrmMT2106
 				rowFind("D_YOSAN_SORI") = CDec(rowFind("D_YOSAN_SORI")) + gItemData.decY_Sori
 			Case 11
 				rowFind("ZD_KOSU") = CDec(rowFind("ZD_KOSU")) + gItemData.decKosu
-				rowFind("ZD_DKEI") = CDec(rowFind("ZD_DKEI")) + gItemData.decUrkei
-				rowFind("ZD_URKEI") = CDec(rowFind("ZD_URKEI")) + gItemData.decUrkei    '同じ数
+				rowFind("ZD_DKEI") = CDec(rowFind("ZD_DKEI")) + gItemData.decDkei
+				rowFind("ZD_URKEI") = CDec(rowFind("ZD_URKEI")) + gItemData.decUrkei
 				rowFind("ZD_SORI") = CDec(rowFind("ZD_SORI")) + gItemData.decSori
 			Case 12
 				rowFind("ZD_KYAKU") = CDec(rowFind("ZD_KYAKU")) + gItemData.decKyaku
@@ -2319,6 +2319,7 @@ Public Class mFrmMT2106
 
 					mFrmMT2106_設定 = New FrmMT2106_設定()
 					mFrmMT2106_設定.ShowDialog()                                '設定パラメータの場合
+					mFrmMT2106_設定.Dispose()
 					mFrmMT2106_設定 = Nothing
 					.CntFP.cntsubFP_Disp(1)
 
@@ -2341,6 +2342,7 @@ Public Class mFrmMT2106
 							' display, 2 direct print, 3 PDF.
 							gintPrintType = 1
 							mFrmRptPrint.ShowDialog()
+							mFrmRptPrint.Dispose()
 							mFrmRptPrint = Nothing
 						End If
 					End If
@@ -2361,6 +2363,7 @@ Public Class mFrmMT2106
 							gFrmプリント範囲.CntFP.Refresh()
 
 							mFrmRptPrint.ShowDialog()
+							mFrmRptPrint.Dispose()
 							mFrmRptPrint = Nothing
 
 							With gobjCommDB
@@ -2394,6 +2397,7 @@ Public Class mFrmMT2106
 
 								gintPrintType = 3
 								mFrmRptPrint.ShowDialog()
+								mFrmRptPrint.Dispose()
 								mFrmRptPrint = Nothing
 
 							End If
