@@ -97,14 +97,6 @@ Public Class RptMT2106_Out
 
 
     Private Sub RptMT2106_Out_FetchData(ByVal sender As System.Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim L As Integer = gdtbMain.Columns.Count           ' 列数
-        Dim J As Integer
-        Dim objValues(1) As Object
-        Dim objValues_Wk(0) As Object
-
-        '*****変数の初期化*****
-        J = 0
-
         '*****フィールドに値を代入*****
         If mintI > mintDitailMax - 1 Then
             ' Must be set before leaving, since Rows(mintI) below would otherwise be read past the

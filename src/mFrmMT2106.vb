@@ -1220,7 +1220,6 @@ Public Class mFrmMT2106
 		' Asks the common routine for a target file. It then writes the heading, title, column
 		' header and detail lines in that order. Only status 0, a chosen file, leads to
 		' writing. Statuses 1, 2 and any other value only show a message.
-		Dim strFileName As String   'CSVファイル名称
 		Dim intStatus As Integer   '戻り値
 
 		With gobjCommDB
@@ -1251,7 +1250,6 @@ Public Class mFrmMT2106
 
 		gobjCommDB.pfcCSV_Write_Main()          'CSV書出(共通処理)
 
-		strFileName = gobjCommDB.mstrCSV_Write_File_Name      'CSVファイル名称取り込み
 		intStatus = gobjCommDB.mintCSV_Write_Status           'ステータスコード取り込み
 
 		Select Case intStatus                               '0:OK 1:NG 2:キャンセル 9:重大なエラー
@@ -3013,7 +3011,6 @@ Public Class mFrmMT2106
 		' Uses the common file chooser, set up through the same CSV fields, to pick a PDF
 		' name. The returned status decides the caller's next step, and only 0 goes on to
 		' render the report.
-		Dim strFileName As String   'PDFファイル名称
 		Dim intStatus As Integer   '戻り値
 
 		' The PDF folder always comes from its own setting and is not remembered afterwards,
@@ -3026,7 +3023,6 @@ Public Class mFrmMT2106
 
 		Call gobjCommDB.pfcCSV_Write_Main()          'CSV書出(共通処理)
 
-		strFileName = gobjCommDB.mstrCSV_Write_File_Name      'ファイル名称取り込み
 		intStatus = gobjCommDB.mintCSV_Write_Status           'ステータスコード取り込み
 
 		Select Case intStatus                               '0:OK 1:NG 2:キャンセル 9:重大なエラー
@@ -3263,13 +3259,9 @@ Public Class mFrmMT2106
 		Dim dtmTemp As Date
 		Dim dtmEnd As Date
 		Dim intI As Integer
-		Dim intStart As Integer
-		Dim intEnd As Integer
 
 		dtmStart = CDate(Format(gobj日付管理.mintStart月日付, "0000/00/00"))
 		dtmEnd = CDate(Format(gobj日付管理.mintEnd月日付, "0000/00/00"))
-		intStart = CInt(gobj日付管理.mintStart月日付)
-		intEnd = CInt(gobj日付管理.mintEnd月日付)
 		For intI = 0 To 31
 			' Stepping a Date and converting it to yyyyMMdd handles month ends. A start of
 			' 20240130 gives 20240130, 20240131, 20240201 and so on.
