@@ -220,8 +220,8 @@ Public Class mFrmMT2106
 
 		' These replace the database date and time taken above with the local clock. The
 		' dialog's default dates are built from this value.
-		gintSTART_Date = CInt(Format((Now), "yyyyMMdd"))
-		gintSTART_Time = CInt(Format((Now), "HHmmss"))
+		gintSTART_Date = CInt(Format(Now, "yyyyMMdd"))
+		gintSTART_Time = CInt(Format(Now, "HHmmss"))
 
 		Call subMainDataTable_Set()
 
@@ -1336,7 +1336,7 @@ Public Class mFrmMT2106
 		Select Case gintRbnFlag2
 
 			Case 3    '月次
-				strData = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & CStr(gFrmプリント範囲.txt年月From.Text).Trim & ")(" & gstrPGMID & ")" & vbCrLf
+				strData = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gFrmプリント範囲.txt年月From.Text.Trim & ")(" & gstrPGMID & ")" & vbCrLf
 
 		End Select
 
