@@ -11,7 +11,7 @@ Public Class RptMT2106_Out
     ''' <summary>
     ''' Row counter that drives the grey shading of alternate detail rows.
     ''' </summary>
-    Private i As Integer = 1
+    Private mintDetailCnt As Integer = 1
     Private mintGyo As Integer
     Private mintDataMax As Integer
     ''' <summary>
@@ -70,9 +70,9 @@ Public Class RptMT2106_Out
         Me.Fields.Add("Y_SORI")
 
 
-        ' Counters are reset at the start of each run. Each group header sets i to 1 again before
-        ' any of its detail rows print.
-        i = 0
+        ' Counters are reset at the start of each run. Each group header sets mintDetailCnt to 1
+        ' again before any of its detail rows print.
+        mintDetailCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True                       '１行出力フラグ初期化
@@ -145,9 +145,9 @@ Public Class RptMT2106_Out
         ' splits it into a store level and a department level in the bookmark tree.
         Detail.AddBookmark("(店舗：" & lblTenpoCD.Text & ")" & lblTenpoNM.Text & "\(部門 :" & lblbumonCD.Text & ")" & lblBumonNM.Text)
 
-        ' Alternate rows are greyed. GrpHead_Format resets i to 1, so the first row under each
-        ' store and department header is always white and the second grey.
-        If i Mod 2 = 0 Then
+        ' Alternate rows are greyed. GrpHead_Format resets mintDetailCnt to 1, so the first row
+        ' under each store and department header is always white and the second grey.
+        If mintDetailCnt Mod 2 = 0 Then
             Detail.BackColor = System.Drawing.Color.Gainsboro
         Else
             ' Nothing gives Color.Empty. It must be set explicitly because the same Detail section
@@ -155,7 +155,7 @@ Public Class RptMT2106_Out
             Detail.BackColor = Nothing
         End If
 
-        i = i + 1
+        mintDetailCnt = mintDetailCnt + 1
         Dim H_KINGAKU As Decimal
         Dim M_KINGAKU As Decimal
 
@@ -212,7 +212,7 @@ Public Class RptMT2106_Out
 
         ' Restarts the shading so each group begins on an unshaded row, however many rows the
         ' previous group had.
-        i = 1
+        mintDetailCnt = 1
     End Sub
 
 #Region "タイトル項目表示処理"

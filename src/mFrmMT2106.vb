@@ -3077,9 +3077,9 @@ Public Class mFrmMT2106
 		' rows remain, and every output action stops on False.
 		Fncデータ取得実行 = True
 
-		Dim strTutle As String
+		Dim strSortText As String
 		' Sort order for the final table. The CSV detail lines are written in this order.
-		strTutle = "TENPO , BUMON , DATE  "
+		strSortText = "TENPO , BUMON , DATE  "
 
 		With gFrmプリント範囲
 
@@ -3179,7 +3179,7 @@ Public Class mFrmMT2106
 				' sorted view fills the copy in key order. The global then points to the new
 				' table, and the old one is left empty.
 				dtbTemp = gdtbMain.Clone
-				dtvTemp.Sort = strTutle
+				dtvTemp.Sort = strSortText
 				'ビューの順番にデータテーブルへ行転送する
 				For Each drvTemp In dtvTemp
 
